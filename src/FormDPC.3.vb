@@ -236,7 +236,6 @@ Partial Public Class FormDPC
         '
         'MenuItem6
         '
-        Me.MenuItem6.Enabled = False
         Me.MenuItem6.Index = 2
         Me.MenuItem6.Text = "Tag Translation Utility"
         '
@@ -462,6 +461,7 @@ Partial Public Class FormDPC
         '
         'DGVoccur
         '
+        Me.DGVoccur.AllowUserToAddRows = False
         Me.DGVoccur.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.DisplayedCells
         Me.DGVoccur.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.DisplayedCells
         Me.DGVoccur.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
@@ -664,6 +664,7 @@ Partial Public Class FormDPC
                 Try
                     For Each MessageLine In reclist
                         splitstring = Split(MessageLine, ",")
+                        f_field_string = "" : f_location = "" : f_string_3 = "" : f_string_4 = ""
                         ' An empty line splits to one empty field, falls to Case Else and is
                         ' skipped.
                         datatype = splitstring(0)

@@ -389,7 +389,7 @@ Partial Public Class FormDPC
                             If DateTime.Compare(CurrentDetectionTime, d_t_checker) < 0 Then Throw New ApplicationException("Data record error 8")
                             If DateTime.Compare(CurrentDetectionTime, d_t_checker_max) > 0 Then Throw New ApplicationException("Data record error 9")
                             ' Values are positional and must follow the column order of
-                            ' occur_table. The grid code below also needs the columns "ID", "Date
+                            ' occur_table. The grid code below also needs the columns "id", "Date
                             ' & Time", "Telemetry", "Units", "extra_1", "extra_2", "lat" and
                             ' "lon".
                             occur_table.Rows.Add(" ", currentRX, CurrentDetectionTime, SR_Text, Tempnum, 0, "", Extra_1, Extra_2, latitudestring, longitudestring)
@@ -571,7 +571,7 @@ Partial Public Class FormDPC
         DGVoccur.DataSource = occur_table
         ' The quoted slashes keep "/" as the date separator regardless of culture.
         DGVoccur.Columns("Date & Time").DefaultCellStyle.Format = "MM'/'dd'/'yyyy HH:mm:ss"
-        DGVoccur.Columns("ID").Visible = False
+        DGVoccur.Columns("id").Visible = False
         DGVoccur.Columns("Telemetry").Visible = False
         DGVoccur.Columns("Units").Visible = False
         DGVoccur.Columns("extra_1").Visible = False

@@ -172,7 +172,8 @@ Partial Public Class FormDPC
                         ' A positive result is a 1-based row number in tag_table. maybeTELEM marks
                         ' a telemetry candidate with no tag. Any other value sends the row to
                         ' unk_table.
-                        matched_int = f_pi_match(freq, act_pi)
+                        ' MiniSUR detections are matched through the tag list's "x" lines.
+                        matched_int = If(isMiniSUR, Proc_miniSUR_records(freq, J), f_pi_match(freq, act_pi))
                         If matched_int > 0 Then '------- If T encoder code and pulse interval matched
                             tag = tag_table.Rows(matched_int - 1).Item("Name") '------------------------ Then set up a variable with the name of the matched transmitter ('table.name) 
                             rec = occur_table.Rows(J).Item("Receiver")
@@ -277,7 +278,7 @@ Partial Public Class FormDPC
             Load_Tag_List.Enabled = False
             Menu_AdvOptions.Enabled = False
             DGVoccur.DataSource = det_table
-            DGVoccur.Columns("ID").Visible = True
+            DGVoccur.Columns("id").Visible = True
             DGVoccur.Columns("Telemetry").Visible = False
             DGVoccur.Columns("Units").Visible = False
             DGVoccur.Columns("extra_1").Visible = False

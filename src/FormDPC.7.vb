@@ -1,10 +1,6 @@
 Partial Public Class FormDPC
     Inherits System.Windows.Forms.Form
 
-    Private Const MIN_PI As Integer = &H113 ' nothing under this pulse interval
-    Private Const TEL_PI_MAX As Integer = &H354 ' upper bound of telemetry pulse intervals
-    Private Const TEL_PI_MIN As Integer = &H224 ' lower bound of telemetry pulse intervals
-
     Private Sub ButtonScanTelemetry_Click(sender As Object, e As EventArgs) Handles ButtonScanTelemetry.Click
 
         Dim j, m, k As Integer
@@ -292,8 +288,8 @@ Partial Public Class FormDPC
         DGVoccur.DataSource = view1
         ' Columns are looked up by name, so det_table must carry every column named here or this
         ' throws.
-        DGVoccur.Columns("ID").Visible = True
-        DGVoccur.Columns("telemetry").DefaultCellStyle.Format = "n1"
+        DGVoccur.Columns("id").Visible = True
+        DGVoccur.Columns("Telemetry").DefaultCellStyle.Format = "n1"
         DGVoccur.Columns("Telemetry").Visible = True
         DGVoccur.Columns("Units").Visible = True
         DGVoccur.Columns("extra_1").Visible = False ' project related information

@@ -243,7 +243,8 @@ Partial Public Class FormDPC
             ToolStripStatusLabel1.Text = "Filter Telemetry & Bare rcode"
             ToolStripProgressBar1.Value = 0
             Me.Refresh()
-            For i = 0 To max2
+            ' Walked from the end, since a row set to 0 drops out of this view.
+            For i = max2 To 0 Step -1
                 counter += 1
                 ' Advances the bar once every 501 rows and wraps it at 100.
                 If counter > 500 Then
@@ -259,7 +260,6 @@ Partial Public Class FormDPC
                 rrx = dv(i).Item("Frequency")
                 If pic > teleMAX Or pic < teleMIN Then
                     dv(i).Item("Confidence") = 0   'do the Telemetry value here for those with 1 confidence
-                    i += 1
                 End If
             Next
         End If
@@ -311,6 +311,8 @@ Partial Public Class FormDPC
 
             Next
         End If
+        ' The grid's current row is left in an edit by the writes above; end it.
+        Me.BindingContext(dv).EndCurrentEdit()
 
         '3. Use receiver database to associate location with receiver here
         dv = New DataView(det_table)
@@ -337,11 +339,12 @@ Partial Public Class FormDPC
                 Next
             Next
         End If
+        Me.BindingContext(dv).EndCurrentEdit()
 
         'and finish up
-        DGVoccur.Columns("ID").Visible = True
+        DGVoccur.Columns("id").Visible = True
         ' Shows one decimal place.
-        DGVoccur.Columns("telemetry").DefaultCellStyle.Format = "n1"
+        DGVoccur.Columns("Telemetry").DefaultCellStyle.Format = "n1"
 
         DGVoccur.Columns("Telemetry").Visible = True
         DGVoccur.Columns("Units").Visible = True

@@ -34,8 +34,8 @@ Partial Public Class FormDPC
                 view_filter = "id = '" & id.Replace("'", "''") & "'"
                 d_view.RowFilter = view_filter
             DGVoccur.DataSource = d_view
-            DGVoccur.Columns("ID").Visible = True
-            DGVoccur.Columns("telemetry").DefaultCellStyle.Format = "n1"
+            DGVoccur.Columns("id").Visible = True
+            DGVoccur.Columns("Telemetry").DefaultCellStyle.Format = "n1"
             DGVoccur.Columns("Telemetry").Visible = True
             DGVoccur.Columns("Units").Visible = True
             DGVoccur.Columns("extra_1").Visible = True
@@ -71,8 +71,8 @@ Partial Public Class FormDPC
         d_view.Sort = "Date & Time"
         DGVoccur.DataSource = d_view
         d_view.RowFilter = "" 'show all ids
-        DGVoccur.Columns("ID").Visible = True
-        DGVoccur.Columns("telemetry").DefaultCellStyle.Format = "n1"
+        DGVoccur.Columns("id").Visible = True
+        DGVoccur.Columns("Telemetry").DefaultCellStyle.Format = "n1"
         DGVoccur.Columns("Telemetry").Visible = True
         DGVoccur.Columns("Units").Visible = True
         DGVoccur.Columns("extra_1").Visible = True
@@ -245,7 +245,7 @@ Partial Public Class FormDPC
     End Sub
 
     ''' <summary>
-    ''' Full reset. It empties the tag, receiver, frequency, occurrence and detection tables. It
+    ''' Full reset. It empties the tag, receiver, frequency, occurrence, detection and unknown tables. It
     ''' also disables every action that needs loaded data until files are loaded again.
     ''' </summary>
     Private Sub redo()
@@ -270,6 +270,7 @@ Partial Public Class FormDPC
         LMCfreqs_table.Clear()
         occur_table.Clear()
         det_table.Clear()
+        unk_table.Clear()
 
 
         DGVtags.DataSource = tag_table
@@ -316,6 +317,7 @@ Partial Public Class FormDPC
 
         occur_table.Clear()
         det_table.Clear()
+        unk_table.Clear()
 
 
         DGVtags.DataSource = tag_table
@@ -703,7 +705,7 @@ Partial Public Class FormDPC
 
                         ' Only the receiver, time, frequency and interval columns stay visible for
                         ' loaded occurrences.
-                        DGVoccur.Columns("ID").Visible = False
+                        DGVoccur.Columns("id").Visible = False
                         DGVoccur.Columns("Telemetry").Visible = False
                         DGVoccur.Columns("Units").Visible = False
 

@@ -97,7 +97,7 @@ Partial Public Class FormDPC
     Private current_tagname As String
     Private tagnamespacecntr As Integer
     Private tags_in_file_count As Integer
-    Private FileNames As String()
+    Private FileNames(99) As String
 
     Private interval_tolerance As Int16
     Private ConfMinutes As Integer
