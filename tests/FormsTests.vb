@@ -24,7 +24,7 @@ Public Class FormsTests
                    Answer(fill, "OK", fill, "OK", Nothing, "OK", Nothing, "Cancel")
                    Handle(main, "MenuItem3_Click")
                    Handle(main, "MenuItem3_Click")
-                   Assert.Equal({"R9,45.5N,122.6W,dock,0"}, main.RXloc_table.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray())
+                   Assert.Equal({"R9,45.5N,122.6W,dock,0"}, Lines(main.RXloc_table))
                    Dim shown As New List(Of String)
                    Answer(Sub(f As Form)
                               For Each row As DataGridViewRow In CType(f, DialogViewRxlist).DGV_rx.Rows
@@ -48,7 +48,7 @@ Public Class FormsTests
                    ' An interval that is not a number is refused with a message.
                    Answer(fill("abc"), "OK", Nothing, "OK", fill("1000"), "OK")
                    Handle(main, "MenuItem2_Click_1")
-                   Assert.Equal({"T2,RX01,6/1/2024 12:30:00 PM,70.0,1000,0,,,,,,2,"}, main.det_table.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray())
+                   Assert.Equal({"T2,RX01,6/1/2024 12:30:00 PM,70.0,1000,0,,,,,,2,"}, Lines(main.det_table))
                    Assert.Equal({"0", "1"}, Rows(main.tag_table, "Detections"))
                End Sub)
     End Sub

@@ -4,8 +4,8 @@ Public Class ScanTests
         Ui.Run(Sub(main)
                    Dim dir = NewFolder()
                    ' A comma record dated 2004 is rejected; the user declines to save it.
-                   Answer(dir & "/" & "comma.txt", "Open", Nothing, "No")
-                   WriteFile(dir, "comma.txt", ">", "RX01,$00", "12:00:00,06/01/24,69.0,1000,00,00", "12:00:00,06/01/04,69.0,1000,00,00")
+                   Dim comma = WriteFile(dir, "comma.txt", ">", "RX01,$00", "12:00:00,06/01/24,69.0,1000,00,00", "12:00:00,06/01/04,69.0,1000,00,00")
+                   Answer(comma, "Open", Nothing, "No")
                    Handle(main, "Load_Raw_Data_Files_Click")
                    ' CF3: time, date, type nibble 0, rate &H45 = 69, code &H3E8 = 1000.
                    LoadRaw(main, WriteFile(dir, "cf3.txt", ">", "RX02,$19", "00120000060124" & "00" & "45" & "000003E8"))

@@ -36,6 +36,11 @@ Module Steps
         main.ButtonScan.PerformClick()
     End Sub
 
+    ''' <summary>Each row of the table as its values joined by commas.</summary>
+    Function Lines(table As DataTable) As String()
+        Return table.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
+    End Function
+
     Function Rows(table As DataTable, column As String) As String()
         Return table.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(column))).ToArray()
     End Function

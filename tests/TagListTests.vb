@@ -26,11 +26,11 @@ Public Class TagListTests
                    Answer(dir & "/saved.lst", "Save")
                    Handle(main, "MI_TagListSave_Click")
                    Assert.Equal({"p,69,1000,T1,50", "t,70,1000,T2", "z,RX01,45.5N,122.6W,"}, File.ReadAllLines(dir & "/saved.lst"))
-                   Dim before = main.tag_table.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
+                   Dim before = Lines(main.tag_table)
                    Answer(Nothing, "OK")
                    Handle(main, "Menu_RedoItem_Click")
                    LoadTags(main, dir & "/saved.lst")
-                   Assert.Equal(before, main.tag_table.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", r.ItemArray)).ToArray())
+                   Assert.Equal(before, Lines(main.tag_table))
                    Assert.Equal({"45.5N"}, Rows(main.RXloc_table, "r_lat"))
                End Sub)
     End Sub
