@@ -253,11 +253,13 @@ Partial Public Class FormDPC
         number_of_tags = 0
         DetCount = 0
         IdCount = 0
+        TelemCount = 0
+        isMiniSUR = False
         file_error = False
         taglistfileloaded = False
         ButtonScan.Enabled = False
         ButtonConfidence.Enabled = False
-        ButtonConfidence.Enabled = False
+        ButtonScanTelemetry.Enabled = False
         Menu_Graphic.Enabled = False
         MenuItemDisplayGraphic.Enabled = False
         MenuItemExportSURfile.Enabled = False
@@ -298,6 +300,8 @@ Partial Public Class FormDPC
         'clear all data but keep taglist
         DetCount = 0
         IdCount = 0
+        TelemCount = 0
+        isMiniSUR = False
 
         ' Zeroes each tag's detection count. number_of_tags must not exceed the row count of
         ' tag_table, or the row index goes out of range.
@@ -308,7 +312,7 @@ Partial Public Class FormDPC
         file_error = False
         ButtonScan.Enabled = False
         ButtonConfidence.Enabled = False
-        ButtonConfidence.Enabled = False
+        ButtonScanTelemetry.Enabled = False
         Menu_Graphic.Enabled = False
         MenuItemDisplayGraphic.Enabled = False
         MenuItemExportSURfile.Enabled = False

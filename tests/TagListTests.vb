@@ -39,7 +39,9 @@ Public Class TagListTests
     Sub RestartClearsEveryTable()
         Ui.Run(Sub(main)
                    Dim dir = NewFolder()
-                   LoadAndScan(main, dir, {"p,69,1000,T1", "z,RX01,1N,2W"}, RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1000", "12:01:00,06/01/24,69.0,1500"))
+                   ' A MiniSUR receiver's match and telemetry-band detection leave the telemetry count and the MiniSUR flag set.
+                   LoadAndScan(main, dir, {"p,69,1000,T1", "x,1,69,150", "z,RX01,1N,2W"}, RawFile(dir, "mSUR9", "12:00:00,06/01/24,150.0,1000", "12:01:00,06/01/24,150.0,700"))
+                   Assert.True(main.ButtonScanTelemetry.Enabled)
                    Answer(Nothing, "OK")
                    Handle(main, "Menu_RedoItem_Click")
                    For Each table As DataTable In main.study_dataset.Tables
@@ -48,6 +50,15 @@ Public Class TagListTests
                    Assert.True(main.Load_Raw_Files.Enabled)
                    Assert.True(main.Load_Tag_List.Enabled)
                    Assert.True(main.Menu_AdvOptions.Enabled)
+                   Assert.False(main.ButtonScanTelemetry.Enabled)
+                   ' A regular receiver's saved occurrences then scan as after a fresh start.
+                   Answer(WriteFile(dir, "occ.txt", " ,RX01,06/01/2024 12:00:00,69.0,1000,0,,,,,"), "Open")
+                   Handle(main, "MI_LoadOccur_Click")
+                   LoadTags(main, dir & "/tags.lst")
+                   main.ButtonScan.PerformClick()
+                   Assert.Equal({"T1"}, Rows(main.det_table, "id"))
+                   Assert.True(main.ButtonConfidence.Enabled)
+                   Assert.False(main.ButtonScanTelemetry.Enabled)
                End Sub)
     End Sub
 
@@ -55,13 +66,20 @@ Public Class TagListTests
     Sub RestartKeepingTheTagList()
         Ui.Run(Sub(main)
                    Dim dir = NewFolder()
-                   LoadAndScan(main, dir, {"p,69,1000,T1"}, RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1000", "12:01:00,06/01/24,69.0,1500"))
+                   LoadAndScan(main, dir, {"p,69,1000,T1", "x,1,69,150"}, RawFile(dir, "mSUR9", "12:00:00,06/01/24,150.0,1000", "12:01:00,06/01/24,150.0,700", "12:02:00,06/01/24,150.0,1500"))
+                   Assert.True(main.ButtonScanTelemetry.Enabled)
                    Answer(Nothing, "OK")
                    Handle(main, "Menu_Redo_KeepTL_Click")
+                   Assert.False(main.ButtonScanTelemetry.Enabled)
                    Assert.Equal({"T1"}, Rows(main.tag_table, "Name"))
                    Assert.Equal({"0"}, Rows(main.tag_table, "Detections"))
                    Assert.Equal(0, main.det_table.Rows.Count + main.occur_table.Rows.Count + main.unk_table.Rows.Count)
                    Assert.True(main.Load_Raw_Files.Enabled)
+                   ' A regular receiver's saved occurrences then scan as after a fresh start.
+                   Answer(WriteFile(dir, "occ.txt", " ,RX01,06/01/2024 12:00:00,69.0,1000,0,,,,,"), "Open")
+                   Handle(main, "MI_LoadOccur_Click")
+                   main.ButtonScan.PerformClick()
+                   Assert.True(main.ButtonConfidence.Enabled)
                End Sub)
     End Sub
 End Class
