@@ -646,6 +646,7 @@ Partial Public Class FormDPC
                 file_error = False ' init to false
 
                 Try 'read all records of the file
+                    _fileReader.Close()
                     _fileReader = My.Computer.FileSystem.OpenTextFileReader(OpenFileName2)
                     ' The whole file is read into memory first, so the reader is closed before any
                     ' line is parsed.

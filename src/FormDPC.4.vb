@@ -36,6 +36,7 @@ Partial Public Class FormDPC
             ' Files run from the last selected name back to the first, and current_file_index
             ' counts the ones still to process. It is always one past the array slot it points at,
             ' so every access uses current_file_index - 1.
+            Load_Raw_Files.Enabled = False
             Do While current_file_index > 0
 
 
@@ -62,6 +63,7 @@ Partial Public Class FormDPC
                 current_file_index -= 1
 
             Loop
+            Load_Raw_Files.Enabled = True
         End If
 
     End Sub

@@ -41,7 +41,7 @@ Partial Public Class FormDPC
         Dim latsign As String = ""
         Dim lonsign As String = ""
         Dim degnum As Short
-        Dim minnum As Short
+        Dim minnum As Integer
         Dim xnum As Double
 
 
@@ -93,7 +93,6 @@ Partial Public Class FormDPC
                 Else
                     file_lines.Remove(Ln)
                     Ln = ""
-                    ndc = ndc + 1
                 End If
 
             Loop Until Len(Ln) > 0
@@ -259,13 +258,14 @@ Partial Public Class FormDPC
                                             NSdeg = Val("&H" + Mid(Ln, 25, 4))
                                             NSmin = Val("&H" + Mid(Ln, 29, 4))
                                             EWdeg = Val("&H" + Mid(Ln, 33, 4))
+                                            If EWdeg < 0 Then EWdeg = 65536 + EWdeg
                                             EWmin = Val("&H" + Mid(Ln, 37, 4))
                                             ' All-zero position fields mean no position, and lat
                                             ' and lon then stay empty.
                                             If NSdeg + EWdeg > 0 Then
                                                 latsign = "W" : lonsign = "N"
-                                                ' degnum and minnum are Short, so a field above
-                                                ' 32767 overflows here and the line is rejected.
+                                                ' minnum is an Integer, since an eastern third
+                                                ' field goes up to 36000.
                                                 degnum = NSdeg
                                                 minnum = EWdeg
                                                 ' 9000 is added to the first field for south and
@@ -351,7 +351,7 @@ Partial Public Class FormDPC
                                     End If
 
                                     Select Case SR_Text
-                                        Case "00.0", "01.0", "02.0", "04.0", "06.0", "08.0" 'New base-10 tag, type 05, analog, and base-16 with units
+                                        Case "00.0", "01.0", "01.9", "02.0", "04.0", "06.0", "08.0" 'New base-10 tag, type 05, analog, and base-16 with units
 
                                             TelemType = Val(Form_Text)
                                             If TelemType < 0 Then
@@ -409,6 +409,7 @@ Partial Public Class FormDPC
 
                     Catch ex As Exception
                         file_error = True
+                        Time_text = "" : Date_Text = "" : SR_Text = "" : Extra_1 = "" : Extra_2 = "" : latitudestring = "" : longitudestring = ""
                         ' The first entry is a "Source=" line, which is why the count shown later
                         ' subtracts one.
                         If file_messages.Count = 0 Then
@@ -441,7 +442,7 @@ Partial Public Class FormDPC
                             Form_Text = Mid(Ln, 19, 8)
                             ' The code is eight hex digits at columns 19-26. Non-hex text throws
                             ' and rejects the line.
-                            TelemType = Convert.ToInt32(Form_Text, 16)
+                            TelemType = Convert.ToUInt32(Form_Text, 16)
                             Form_Text = Str(TelemType)
 
                             Date_Text = Mid(Ln, 9, 2) + "/" + Mid(Ln, 11, 2) + "/" + Mid(Ln, 13, 2)
@@ -511,12 +512,15 @@ Partial Public Class FormDPC
 
 
             Case "$02"
+                ToolStripStatusLabel1.Text = ""
                 MsgBox("File formatted as a SURloc data file, not imported")
                 Exit Sub
             Case "$03", "$05", "$15", "$17", "$22"
+                ToolStripStatusLabel1.Text = ""
                 MsgBox("File formatted as a SpreadsheetReady Data file, use Excel to append")
                 Exit Sub
             Case Else
+                ToolStripStatusLabel1.Text = ""
                 MsgBox("File not formatted as a 'raw data file'")
                 Exit Sub
         End Select
@@ -527,6 +531,25 @@ Partial Public Class FormDPC
         ToolStripStatusLabel1.Text = ""
         ToolStripProgressBar1.Value = 0
         Me.Refresh()
+
+        DGVoccur.DataSource = occur_table
+        ' The quoted slashes keep "/" as the date separator regardless of culture.
+        DGVoccur.Columns("Date & Time").DefaultCellStyle.Format = "MM'/'dd'/'yyyy HH:mm:ss"
+        DGVoccur.Columns("id").Visible = False
+        DGVoccur.Columns("Telemetry").Visible = False
+        DGVoccur.Columns("Units").Visible = False
+        DGVoccur.Columns("extra_1").Visible = False
+        DGVoccur.Columns("extra_2").Visible = False
+        DGVoccur.Columns("lat").Visible = False
+        DGVoccur.Columns("lon").Visible = False
+
+        DGVoccur.Show()
+        DGVoccur.Refresh()
+        ToolStripProgressBar1.Value = 0
+        ' DetCount is never reset here, so the label shows the total across all loaded files.
+        LabelDetections.Text = DetCount
+        Me.Refresh()
+
         If file_error Then
 
             If MsgBox(Fname + " had " + CStr(file_messages.Count - 1) + " non-processed line(s), save to file?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -567,24 +590,6 @@ Partial Public Class FormDPC
             End If
 
         End If
-
-        DGVoccur.DataSource = occur_table
-        ' The quoted slashes keep "/" as the date separator regardless of culture.
-        DGVoccur.Columns("Date & Time").DefaultCellStyle.Format = "MM'/'dd'/'yyyy HH:mm:ss"
-        DGVoccur.Columns("id").Visible = False
-        DGVoccur.Columns("Telemetry").Visible = False
-        DGVoccur.Columns("Units").Visible = False
-        DGVoccur.Columns("extra_1").Visible = False
-        DGVoccur.Columns("extra_2").Visible = False
-        DGVoccur.Columns("lat").Visible = False
-        DGVoccur.Columns("lon").Visible = False
-
-        DGVoccur.Show()
-        DGVoccur.Refresh()
-        ToolStripProgressBar1.Value = 0
-        ' DetCount is never reset here, so the label shows the total across all loaded files.
-        LabelDetections.Text = DetCount
-        Me.Refresh()
 
     End Sub
 

@@ -104,6 +104,7 @@ Partial Public Class FormDPC
         ToolStripProgressBar1.Value = 0
         Me.Refresh()
         Me.Cursor = Cursors.WaitCursor
+        Me.Enabled = False
         For J = 0 To occur_table.Rows.Count - 1 'work down the whole 'occur_table'
             bob += 1
             ' The bar advances one step every 501 rows and wraps back to 0 after 99, so it shows
@@ -117,13 +118,15 @@ Partial Public Class FormDPC
                 Me.Refresh()
             End If
             ' Beyond row 10000, pending window messages are processed on every row, so the form
-            ' stays responsive but its events can run mid-scan.
+            ' repaints; it is disabled meanwhile, so no click runs mid-scan.
             If J > 10000 Then
                 System.Windows.Forms.Application.DoEvents()
             End If
             matched = Split(occur_table.Rows(J).Item("Frequency"), ".") 'pick out the row's 'Frequency' as 2 halves
             If matched.Length > 1 Then
                 valstring = matched(1) 'pick out the second half (just what comes after the dot)
+            Else
+                valstring = ""
             End If
             matched_int = 0
             freq = Val(matched(0))  'set freq to first string, convert to double precision
@@ -256,6 +259,7 @@ Partial Public Class FormDPC
                     matched_int = -1
             End Select
         Next J
+        Me.Enabled = True
         ToolStripStatusLabel1.Text = ""
         ToolStripProgressBar1.Value = 0
         Me.Refresh()

@@ -36,6 +36,7 @@ Partial Public Class FormDPC
         ' label shows only telemetry matched here.
         TelemCount = 0      ' initialize this counter
         Me.Cursor = Cursors.WaitCursor
+        Me.Enabled = False
         For j = 0 To co
             esteps = esteps + 1
             ' The bar steps once per 501 rows and wraps after 99, so it only shows activity, not
@@ -49,7 +50,8 @@ Partial Public Class FormDPC
                 Me.Refresh()
             End If
             ' The UI is pumped only once more than 10000 rows have been walked, to keep large
-            ' tables from freezing the form.
+            ' tables from freezing the form. The form is disabled meanwhile, so no click runs
+            ' mid-scan.
             If (j > 10000) Then
                 Application.DoEvents()
             End If
@@ -283,6 +285,7 @@ Partial Public Class FormDPC
                 End If
             End If
         Next
+        Me.Enabled = True
 
         ' now try to display the occurrence file
         DGVoccur.DataSource = view1

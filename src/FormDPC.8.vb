@@ -25,7 +25,8 @@ Partial Public Class FormDPC
         Dim tid As String, ant As String, tlocal As Date, fr As String, int As String, extra As String
         Dim detstr As String, tl As String, tlon As String
 
-        Select Case freq
+        ' Rows below frequency 10 carry the flag as their frequency, and their fr_flag is "0".
+        Select Case If(fr_flag = "0", freq, fr_flag)
 
             Case 1
                 For k = 0 To tag_table.Rows.Count - 1
@@ -233,6 +234,9 @@ Partial Public Class FormDPC
         Dim j As Integer
 
         Me.Cursor = Cursors.WaitCursor
+        ' The form is disabled while the passes run, since their DoEvents would let a click run
+        ' mid-scan.
+        Me.Enabled = False
         '1. filter "clearly inside confidence range"
         Dim dv As New DataView(det_table)           'to be sorted and filtered
         dv.Sort = "Receiver, ID, Date & Time"  'for the consecutive detection (time between) part
@@ -253,7 +257,7 @@ Partial Public Class FormDPC
                     If ToolStripProgressBar1.Value > 99 Then ToolStripProgressBar1.Value = 0
                     Me.Refresh()
                 End If
-                ' Past 10000 rows, pending UI events, including clicks, can run inside this loop.
+                ' Past 10000 rows, pending UI events are processed inside this loop.
                 If i > 10000 Then Application.DoEvents()
 
                 pic = dv(i).Item("Interval")
@@ -271,9 +275,9 @@ Partial Public Class FormDPC
         ' shift during the loop.
         dv.RowFilter = "Confidence = '" & 4 & "'" & " or " & "Confidence = '" & 2 & "'" & " or " & "Confidence = '" & 5 & "'" & " or " & "Confidence = '" & 3 & "'"
         DGVoccur.DataSource = dv
-        ' Count - 2 leaves room for the pair (i, i + 1). Fewer than four rows skip the scan.
+        ' Count - 2 leaves room for the pair (i, i + 1). Fewer than two rows skip the scan.
         max2 = dv.Count - 2
-        If max2 >= 2 Then
+        If max2 >= 0 Then
             ToolStripStatusLabel1.Text = "Confidence Scan"
             ToolStripProgressBar1.Value = 0
             Me.Refresh()
@@ -359,6 +363,7 @@ Partial Public Class FormDPC
         ' Disabling stops a second click from adding to r_det again and rerunning the passes.
         ButtonConfidence.Enabled = False
         MenuItem2.Enabled = True
+        Me.Enabled = True
         Me.Cursor = Cursors.Default
         ToolStripStatusLabel1.Text = ""
         ToolStripProgressBar1.Value = 0

@@ -132,7 +132,7 @@ Partial Public Class FormDPC
                     MessageBox.Show(ex.Message)
 
                 End Try
-                _saveWriter.Close()
+                If _saveWriter IsNot Nothing Then _saveWriter.Close()
 
             End If
         End If
@@ -659,7 +659,7 @@ Partial Public Class FormDPC
 
                 End Try
 
-                _saveWriter.Close()
+                If _saveWriter IsNot Nothing Then _saveWriter.Close()
 
             End If
         End If

@@ -3,21 +3,27 @@ Public Class ScanTests
     Sub LoadRawFilesOfEachFormat()
         Ui.Run(Sub(main)
                    Dim dir = NewFolder()
-                   ' A comma record dated 2004 is rejected; the user declines to save it.
+                   ' A comma record dated 2004 is rejected; the user agrees to save it, then cancels the save.
                    Dim comma = WriteFile(dir, "comma.txt", ">", "RX01,$00", "12:00:00,06/01/24,69.0,1000,00,00", "12:00:00,06/01/04,69.0,1000,00,00")
-                   Answer(comma, "Open", Nothing, "No")
+                   Answer(comma, "Open", Nothing, "Yes", Nothing, "Cancel")
                    Handle(main, "Load_Raw_Data_Files_Click")
-                   ' CF3: time, date, type nibble 0, rate &H45 = 69, code &H3E8 = 1000.
-                   LoadRaw(main, WriteFile(dir, "cf3.txt", ">", "RX02,$19", "00120000060124" & "00" & "45" & "000003E8"))
+                   Assert.Equal("1", main.LabelDetections.Text)
+                   Assert.Same(main.occur_table, main.DGVoccur.DataSource)
+                   ' CF3 after one header line: time, date, type nibble 0, rate &H45 = 69, code &H3E8 = 1000.
+                   LoadRaw(main, WriteFile(dir, "cf3.txt", "CF3 export", ">", "RX02,$19", "00120000060124" & "00" & "45" & "000003E8"))
                    ' Hex: rate &H52 / 2 + 28 = 69, code E803 low byte first = 1000.
                    LoadRaw(main, WriteFile(dir, "raw.hst", ">", "RX03,$00", "00120000060124" & "52" & "E803" & "00"))
-                   Assert.Equal({"RX01", "RX02", "RX03"}, Rows(main.occur_table, "Receiver"))
-                   Assert.Equal({"69.0", "69.0", "69.0"}, Rows(main.occur_table, "Frequency"))
-                   Assert.Equal({"1000", "1000", "1000"}, Rows(main.occur_table, "Interval"))
+                   ' USR hex of type 5, whose rate byte is its units, at 45 deg 30.5 min N (4530, 5000)
+                   ' and 150 deg 15 min E (15015 + 18000 = &H80F7).
+                   LoadRaw(main, WriteFile(dir, "usr.hst", ">", "08R04,$00", "00120000060124" & "52" & "E803" & "05" & "00" & "11B2" & "1388" & "80F7" & "0000" & "000000"))
+                   Assert.Equal({"RX01", "RX02", "RX03", "08R04"}, Rows(main.occur_table, "Receiver"))
+                   Assert.Equal({"69.0", "69.0", "69.0", "01.9"}, Rows(main.occur_table, "Frequency"))
+                   Assert.Equal({"1000", "1000", "1000", "1000"}, Rows(main.occur_table, "Interval"))
                    Assert.Equal(#6/1/2024 12:00:00 PM#, main.occur_table.Rows(2)("Date & Time"))
-                   Assert.Equal("3", main.LabelDetections.Text)
+                   Assert.Equal({"82", "45.508333N", "150.250000E"}, {main.occur_table.Rows(3)("extra_1"), main.occur_table.Rows(3)("lat"), main.occur_table.Rows(3)("lon")})
+                   Assert.Equal("4", main.LabelDetections.Text)
                    Assert.Same(main.occur_table, main.DGVoccur.DataSource)
-                   Assert.Equal(3, main.DGVoccur.Rows.Count)
+                   Assert.Equal(4, main.DGVoccur.Rows.Count)
                    Assert.False(main.DGVoccur.Columns("id").Visible)
                End Sub)
     End Sub
@@ -26,14 +32,32 @@ Public Class ScanTests
     Sub ScanMatchesTagsByFrequencyAndInterval()
         Ui.Run(Sub(main)
                    Dim dir = NewFolder()
-                   LoadAndScan(main, dir, {"p,69,1000,T1"}, RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1002", "12:01:00,06/01/24,69.0,1010"))
-                   Assert.Equal({"T1"}, Rows(main.det_table, "id"))
+                   ' A frequency with no suffix is matched under none; suffix 2 is matched by frequency alone.
+                   LoadAndScan(main, dir, {"p,69,1000,T1", "p,70,1000,T2", "p,36,1000,T3"},
+                               RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1002", "12:01:00,06/01/24,69.0,1010", "12:02:00,06/01/24,70,1000", "12:03:00,06/01/24,36.2,3E8"))
+                   Assert.Equal({"T1", "T3"}, Rows(main.det_table, "id"))
+                   Assert.Equal({"2", "4"}, Rows(main.det_table, "Confidence"))
                    Assert.Equal({"1010"}, Rows(main.unk_table, "Interval"))
-                   Assert.Equal(1, main.tag_table.Rows(0)("Detections"))
+                   Assert.Equal({"1", "0", "1"}, Rows(main.tag_table, "Detections"))
                    Assert.Equal("1", main.LabelTags.Text)
                    Assert.Same(main.det_table, main.DGVoccur.DataSource)
                    Assert.True(main.DGVoccur.Columns("id").Visible)
                    Assert.False(main.ButtonScan.Enabled)
+               End Sub)
+        Ui.Run(Sub(main)
+                   ' Past row 10000 the scan lets window messages run; a click on Scan then must not start a second scan.
+                   Dim dir = NewFolder()
+                   Dim clicker As New Windows.Forms.Timer With {.Interval = 1}
+                   AddHandler clicker.Tick, Sub()
+                                                clicker.Stop()
+                                                main.ButtonScan.PerformClick()
+                                            End Sub
+                   LoadTags(main, WriteFile(dir, "tags.lst", "p,69,1000,T1"))
+                   LoadRaw(main, RawFile(dir, "RX01", Enumerable.Repeat("12:00:00,06/01/24,69.0,1000", 10002).ToArray()))
+                   clicker.Start()
+                   main.ButtonScan.PerformClick()
+                   clicker.Dispose()
+                   Assert.Equal(10002, main.det_table.Rows.Count)
                End Sub)
     End Sub
 
