@@ -192,6 +192,7 @@ Public Class FormGraphic
             ' Guards the division for ticksize; sd and ed in the same minute would divide by zero.
             If totaltime = 0 Then
                 MsgBox("0 minutes beginning to end")
+                formGraphics.Dispose() : bmp.Dispose() : xFont.Dispose() : xBrush.Dispose() : xFormat.Dispose() : Solid.Dispose()
                 Exit Sub
             End If
 
@@ -228,7 +229,7 @@ Public Class FormGraphic
                         If dateadd > ed Or dateadd < sd Then Continue For
                     Catch
                         ' Will catch object created because no lables identified
-
+                        Continue For
                     End Try
 
                     ' Minutes from sd times ticksize give the x offset. For a 10-day range, 14400
@@ -262,10 +263,12 @@ Public Class FormGraphic
             xFont.Dispose()
             xBrush.Dispose()
             xFormat.Dispose()
+            Solid.Dispose()
 
             PictureBox1.Image = bmp
             ' The Save As JPEG menu writes this bitmap; before any successful draw it is the blank
-            ' 768 x 176 one.
+            ' 768 x 176 one. The one it replaces is no longer shown.
+            outbitmap.Dispose()
             outbitmap = bmp
 
         Catch ex As Exception
@@ -319,6 +322,7 @@ Public Class FormGraphic
             formGraphics.FillRectangle(GrayBrush, New Rectangle(CInt((min2 + (day * (1440 * ticksize)))), first_bar_y, 1, _
             5 + (14 * (nt - 1))))
         Next
+        RegBrush.Dispose() : GrayBrush.Dispose()
 
     End Sub
 
@@ -333,6 +337,7 @@ Public Class FormGraphic
         ' draw middle line for bar
         formGraphics.FillRectangle(RegBrush, New Rectangle(upp_left_x, upp_left_y + tagnamespacecntr, _
             first_bar_x - upp_left_x + picturewidth, 1))
+        RegBrush.Dispose()
 
     End Sub
 
@@ -356,6 +361,7 @@ Public Class FormGraphic
 
         formGraphics.DrawString(ed.ToShortDateString, xFont, xBrush, _
             first_bar_x + picturewidth - 30, first_bar_y - 35, xFormat)
+        xFont.Dispose() : xBrush.Dispose() : xFormat.Dispose()
 
     End Sub
 
@@ -374,6 +380,7 @@ Public Class FormGraphic
 
         'draw left of word and below above bar
         formGraphics.DrawString(s, xFont, xBrush, upp_left_x, tag_text_y, xFormat)
+        xFont.Dispose() : xBrush.Dispose() : xFormat.Dispose()
 
     End Sub
 
