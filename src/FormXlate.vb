@@ -75,6 +75,7 @@ Public Class FormXlate
             xtf = My.Computer.FileSystem.OpenTextFileReader(XlateFile)
         Catch
             MsgBox("XL.File Error")
+            tsw.Close()
             Return
         End Try
 
@@ -88,6 +89,7 @@ Public Class FormXlate
             ' A header without a comma aborts, even if later lines hold entries.
             If (xpos2 = 0) Then
                 MsgBox("No Translations")
+                xtf.Close() : tsw.Close()
                 Return
             End If
             dropped = Mid(storeVal, xpos, (xpos2 - xpos))
@@ -122,11 +124,13 @@ Public Class FormXlate
 
         Catch ex As Exception
             MsgBox("Xlate file error")
+            xtf.Close() : tsw.Close()
             Return
         End Try
 
         If XLentry = 0 Then
             MsgBox("No translation entries")
+            tsw.Close()
             Return
         End If
         ' read the processed file line by line, translating the primary identifier where appropriate
@@ -135,6 +139,7 @@ Public Class FormXlate
             xt2 = My.Computer.FileSystem.OpenTextFileReader(ProcFile)
         Catch
             MsgBox("Proc.File Error")
+            tsw.Close()
             Return
         End Try
         Dim TSWCount As Integer = 0
@@ -144,6 +149,7 @@ Public Class FormXlate
 
                 If xLine <> "" Then
                     xpos = 1
+                    TermStr = "" : oldporig = "" : oldpname = "" : reason = "" : spc = ""
                     xpos2 = InStr(xpos, xLine, ",", CompareMethod.Text)
                     If (xpos2 <> 0) Then
                         TermStr = Mid(xLine, xpos, (xpos2 - xpos))
@@ -220,6 +226,7 @@ Public Class FormXlate
 
         Catch
             MsgBox("File Error (2)")
+            xt2.Close()
             Return
         End Try
 
@@ -228,6 +235,7 @@ Public Class FormXlate
 
         If TSWCount = 0 Then
             MsgBox("No translations performed")
+            System.IO.File.Delete(tfilename)
             Return
         End If
         Dim saveFileDialog1 As New SaveFileDialog
@@ -245,6 +253,7 @@ Public Class FormXlate
                 MsgBox("Process Complete")
             End If
         End If
+        System.IO.File.Delete(tfilename)
 
     End Sub
 
