@@ -15,7 +15,7 @@ Public Class FormAdvOptions
 
     End Sub
 
-    Private Sub HoursSinceIDUpDown_ValueChanged(sender As Object, e As EventArgs) Handles MinutesSinceIDUpDown.ValueChanged
+    Private Sub MinutesSinceIDUpDown_ValueChanged(sender As Object, e As EventArgs) Handles MinutesSinceIDUpDown.ValueChanged
 
     End Sub
 

@@ -8,7 +8,7 @@ Partial Public Class FormDPC
     ''' Double-clicking a tag row lists that tag's detections. The index just past the last tag
     ''' lists unknown detections. Any other index, such as the header at -1, lists all detections.
     ''' </summary>
-    Private Sub DVGtags_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGVtags.CellDoubleClick
+    Private Sub DGVtags_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGVtags.CellDoubleClick
         Dim d_view As DataView
         Dim view_filter As String
         Dim rowIndex As Integer
@@ -550,7 +550,7 @@ Partial Public Class FormDPC
 
     End Sub
 
-    Private Sub MenuItem2_Click_1(sender As System.Object, e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub MenuItem2_Click(sender As System.Object, e As System.EventArgs) Handles MenuItem2.Click
         Try
 
             Dim FormDialog As DialogAddActive = New DialogAddActive

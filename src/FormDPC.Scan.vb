@@ -43,7 +43,7 @@ Partial Public Class FormDPC
         Me.Refresh()
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_AdvOptions.Click
+    Private Sub Menu_AdvOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_AdvOptions.Click
         Dim FormADV As FormAdvOptions
         Try
             FormADV = New FormAdvOptions

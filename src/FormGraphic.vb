@@ -434,7 +434,7 @@ Public Class FormGraphic
 ExitSave:
     End Sub
 
-    Private Sub DTstart_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_start.ValueChanged
+    Private Sub DT_start_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DT_start.ValueChanged
         ' On rejection sd keeps its old value while the picker shows the new one.
         If DT_end.Value < DT_start.Value Then
             MsgBox("End occurs before start")

@@ -23,7 +23,7 @@ Public Class ConfidenceTests
                               CType(f, FormAdvOptions).MinTelemPIUpDown.Value = 600
                               CType(f, FormAdvOptions).MaxTelemPIUpDown.Value = 800
                           End Sub, "Done")
-                   Handle(main, "MenuItem2_Click")
+                   Handle(main, "Menu_AdvOptions_Click")
                    ScanAll(main, dir)
                    Dim conf = Function(id As String, interval As Integer) main.det_table.Select("id = '" & id & "' AND Interval = " & interval).Select(Function(r) CInt(r("Confidence"))).ToArray()
                    Assert.Equal({5, 5}, conf("T1", 1000))

@@ -47,7 +47,7 @@ Public Class FormsTests
                                                           End Sub
                    ' An interval that is not a number is refused with a message.
                    Answer(fill("abc"), "OK", Nothing, "OK", fill("1000"), "OK")
-                   Handle(main, "MenuItem2_Click_1")
+                   Handle(main, "MenuItem2_Click")
                    Assert.Equal({"T2,RX01,6/1/2024 12:30:00 PM,70.0,1000,0,,,,,,2,"}, Lines(main.det_table))
                    Assert.Equal({"0", "1"}, Rows(main.tag_table, "Detections"))
                End Sub)

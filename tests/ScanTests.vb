@@ -107,7 +107,7 @@ Public Class ScanTests
                    Dim dir = NewFolder()
                    LoadAndScan(main, dir, {"p,69,1000,T1", "p,70,1000,T2"},
                                RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1000", "12:01:00,06/01/24,70.0,1000", "12:02:00,06/01/24,70.0,1000"))
-                   Handle(main, "DVGtags_CellDoubleClick", New DataGridViewCellEventArgs(0, 1))
+                   Handle(main, "DGVtags_CellDoubleClick", New DataGridViewCellEventArgs(0, 1))
                    Dim shown As DataView = main.DGVoccur.DataSource
                    Assert.Equal({"T2", "T2"}, shown.Cast(Of DataRowView).Select(Function(r) CStr(r("id"))).ToArray())
                    Assert.Equal(2, main.DGVoccur.Rows.Count)

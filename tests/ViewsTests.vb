@@ -35,7 +35,7 @@ Public Class ViewsTests
                               CType(f, FormAdvOptions).NumericUpDownTolerance.Value = 5
                               CType(f, FormAdvOptions).PI_div_2UpDown.Value = 1200
                           End Sub, "Done")
-                   Handle(main, "MenuItem2_Click")
+                   Handle(main, "Menu_AdvOptions_Click")
                    LoadAndScan(main, dir, {"p,69,1000,T1"}, RawFile(dir, "RX01", "12:00:00,06/01/24,69.0,1005", "12:01:00,06/01/24,69.0,2000"))
                    Assert.Equal({"1005"}, Rows(main.det_table, "Interval"))
                    Assert.Equal({"2000"}, Rows(main.unk_table, "Interval"))
