@@ -175,7 +175,7 @@ Partial Public Class FormDPC
     ''' possible telemetry code and -1 otherwise.
     ''' </summary>
     Private Function Proc_miniSUR_records(ByVal freq, ByVal rec)       'scans probed tag list by tag_frequency, so multiple codes combined to tag list will be processed correctly
-        Dim tempfreq As String = ""
+        Dim tagtype As String = ""
         Dim temp_piC As Integer, tolerance As Integer, tagsearch As Integer, LMCfreq As Integer, countLMC As Integer, correctFreq As Integer
         Try
             temp_piC = occur_table.Rows(rec).Item("Interval")
@@ -203,8 +203,8 @@ Partial Public Class FormDPC
                                 occur_table.Rows(rec).Item("Frequency") = correctFreq
                                 Return tagsearch + 1                'this is what i mean by 'hit'  (tagsearch + 1) needed to do with multiple codes
                             ElseIf temp_piC < TEL_PI_MAX And temp_piC > TEL_PI_MIN And hasTelemetry Then 'From SUR tagfile PItype field: (t)elemetry-analog/code, (p)assive, (a)ctive, (m)ulti
-                                tempfreq = tag_table.Rows(tagsearch).Item("Type")
-                                If tempfreq = "t" Or tempfreq = "p" Or tempfreq = "a" Or tempfreq = "m" Then
+                                tagtype = tag_table.Rows(tagsearch).Item("Type")
+                                If tagtype = "t" Or tagtype = "p" Or tagtype = "a" Or tagtype = "m" Then
                                     occur_table.Rows(rec).Item("Frequency") = correctFreq
                                     TelemCount += 1
                                     Return maybeTELEM

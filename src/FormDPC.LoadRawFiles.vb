@@ -2,21 +2,21 @@ Partial Public Class FormDPC
     Inherits System.Windows.Forms.Form
 
     Public Sub Load_Raw_Data_Files_Click(sender As Object, e As EventArgs) Handles Load_Raw_Files.Click
-        Dim fname As OpenFileDialog, j As Integer, file As String
+        Dim fileDialog As OpenFileDialog, j As Integer, file As String
 
-        fname = New OpenFileDialog()
+        fileDialog = New OpenFileDialog()
         LabelFilePrefix.Text = "Processing File: "
-        fname.Multiselect = True
-        fname.Filter = "Text Files (*.txt)|*.txt|HS Files (*.hst)|*.hst"
-        fname.DefaultExt = ".txt"
-        fname.InitialDirectory = StudyPath
-        fname.Title = "Select RAW Data File(s)"
+        fileDialog.Multiselect = True
+        fileDialog.Filter = "Text Files (*.txt)|*.txt|HS Files (*.hst)|*.hst"
+        fileDialog.DefaultExt = ".txt"
+        fileDialog.InitialDirectory = StudyPath
+        fileDialog.Title = "Select RAW Data File(s)"
 
-        If fname.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        If fileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
             j = 0
             last_file_index = 0
-            For Each file In fname.FileNames
+            For Each file In fileDialog.FileNames
                 FileNames(j) = file
                 j = j + 1
                 ' Choosing more than 99 files shows this message and leaves the handler before any

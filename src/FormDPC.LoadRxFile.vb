@@ -28,7 +28,7 @@ Partial Public Class FormDPC
         Dim d_t_checker As New DateTime(2005, 1, 1, 0, 0, 0)
         Dim d_t_checker_max As DateTime = DateAdd(DateInterval.Year, 5D, Today)
         Dim occurrences As Integer = 0
-        Dim codeblock_start As Integer
+        Dim counter As Integer
         Dim Tempnum As UInt32 = 0 'temporary value to disambiguate code
         Dim TelemType As UInt32 = 0 'temporary value to disambiguate code
         Dim addbytes As Integer = 0 'temporary value to disambiguate code
@@ -40,8 +40,8 @@ Partial Public Class FormDPC
         Dim longitudestring As String = ""
         Dim latsign As String = ""
         Dim lonsign As String = ""
-        Dim degnum As Short
-        Dim minnum As Integer
+        Dim latnum As Short
+        Dim lonnum As Integer
         Dim xnum As Double
 
 
@@ -132,7 +132,7 @@ Partial Public Class FormDPC
 
 
         occurrences = 0
-        codeblock_start = 0
+        counter = 0
         ' Vcode is cleared for each file. Once a record sets it, it stays set for the rest of that
         ' file.
         Vcode = False
@@ -142,11 +142,11 @@ Partial Public Class FormDPC
                 For Each Ln In file_lines
                     Try
                         occurrences = occurrences + 1
-                        codeblock_start = codeblock_start + 1
+                        counter = counter + 1
                         ' The bar advances once every 501 lines and wraps at 100, so it keeps
                         ' cycling on large files.
-                        If codeblock_start > 500 Then
-                            codeblock_start = 0
+                        If counter > 500 Then
+                            counter = 0
                             ToolStripProgressBar1.Value += 1
                             If ToolStripProgressBar1.Value > 99 Then
                                 ToolStripProgressBar1.Value = 0
@@ -263,34 +263,33 @@ Partial Public Class FormDPC
                                             ' All-zero position fields mean no position, and lat
                                             ' and lon then stay empty.
                                             If NSdeg + EWdeg > 0 Then
-                                                latsign = "W" : lonsign = "N"
-                                                ' minnum is an Integer, since an eastern third
+                                                lonsign = "W" : latsign = "N"
+                                                ' lonnum is an Integer, since an eastern third
                                                 ' field goes up to 36000.
-                                                degnum = NSdeg
-                                                minnum = EWdeg
+                                                latnum = NSdeg
+                                                lonnum = EWdeg
                                                 ' 9000 is added to the first field for south and
                                                 ' 18000 to the third for east. For example, EWdeg
                                                 ' 30215 becomes 12215, which is 122 degrees 15
-                                                ' minutes, with latsign "E". Here lonsign carries
-                                                ' N/S and latsign carries E/W.
+                                                ' minutes, with lonsign "E".
                                                 If NSdeg > 9000 Then
-                                                    degnum = NSdeg - 9000
-                                                    lonsign = "S"
+                                                    latnum = NSdeg - 9000
+                                                    latsign = "S"
                                                 End If
                                                 If EWdeg > 18000 Then
-                                                    minnum = EWdeg - 18000
-                                                    latsign = "E"
+                                                    lonnum = EWdeg - 18000
+                                                    lonsign = "E"
                                                 End If
 
-                                                Dim deg1 As Short = Int(degnum / 100)
+                                                Dim deg1 As Short = Int(latnum / 100)
                                                 ' The degree fields hold degrees*100 plus whole
                                                 ' minutes, and the second field of each pair holds
                                                 ' minutes/10000. For example, NSdeg 4530 with NSmin
                                                 ' 5000 gives 45 + 30.5/60 = 45.508333.
-                                                xnum = ((degnum - deg1 * 100) + NSmin / 10000) / 60 + deg1
+                                                xnum = ((latnum - deg1 * 100) + NSmin / 10000) / 60 + deg1
 
-                                                deg1 = Int(minnum / 100)
-                                                Dim ynum As Double = ((minnum - deg1 * 100) + EWmin / 10000) / 60 + deg1
+                                                deg1 = Int(lonnum / 100)
+                                                Dim ynum As Double = ((lonnum - deg1 * 100) + EWmin / 10000) / 60 + deg1
 
                                                 latitudestring = Format(xnum, "###.000000")
                                                 longitudestring = Format(ynum, "##.000000")
@@ -298,21 +297,21 @@ Partial Public Class FormDPC
                                                 ' appended; when it is False the result is signed
                                                 ' decimal degrees with "-" for south and west.
                                                 If LatLonNSEW Then
-                                                    latitudestring = latitudestring & lonsign
-                                                    longitudestring = longitudestring & latsign
+                                                    latitudestring = latitudestring & latsign
+                                                    longitudestring = longitudestring & lonsign
                                                 Else
-                                                    If lonsign = "N" Then
-                                                        lonsign = ""
-                                                    Else
-                                                        lonsign = "-"
-                                                    End If
-                                                    If latsign = "E" Then
+                                                    If latsign = "N" Then
                                                         latsign = ""
                                                     Else
                                                         latsign = "-"
                                                     End If
-                                                    latitudestring = lonsign + latitudestring
-                                                    longitudestring = latsign + longitudestring
+                                                    If lonsign = "E" Then
+                                                        lonsign = ""
+                                                    Else
+                                                        lonsign = "-"
+                                                    End If
+                                                    latitudestring = latsign + latitudestring
+                                                    longitudestring = lonsign + longitudestring
                                                 End If
 
                                             End If
@@ -424,9 +423,9 @@ Partial Public Class FormDPC
                 For Each Ln In file_lines
                     Try
                         occurrences = occurrences + 1
-                        codeblock_start = codeblock_start + 1
-                        If codeblock_start > 500 Then
-                            codeblock_start = 0
+                        counter = counter + 1
+                        If counter > 500 Then
+                            counter = 0
                             ToolStripProgressBar1.Value += 1
                             If ToolStripProgressBar1.Value > 99 Then
                                 ToolStripProgressBar1.Value = 0

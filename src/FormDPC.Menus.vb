@@ -390,7 +390,7 @@ Partial Public Class FormDPC
     Private Sub ExportCSV()
         Dim SaveFileDialog1 As New SaveFileDialog
         Dim d_view As DataView
-        Dim titles As String
+        Dim separator As String
         Dim indx As Integer
         Dim val = ""
         Dim conf = ""
@@ -439,28 +439,28 @@ Partial Public Class FormDPC
                 Try
                     _saveWriter = New StreamWriter(SaveFileName)
                     Dim sb As New StringBuilder
-                    titles = ""
+                    separator = ""
                     ' The header and each data row walk det_table.Columns in the same order, so
                     ' every field lines up with its title.
                     For Each column As DataColumn In det_table.Columns
-                        sb.Append(titles).Append(column.ColumnName)
-                        titles = ","
+                        sb.Append(separator).Append(column.ColumnName)
+                        separator = ","
                     Next
                     _saveWriter.WriteLine(sb.ToString)
 
-                    titles = ""
+                    separator = ""
 
                     d_view.Sort = "Date & Time"
                     For indx = 0 To d_view.Count - 1
-                        titles = ""
+                        separator = ""
                         sb = New StringBuilder
                         For Each column As DataColumn In det_table.Columns
                             val = d_view(indx).Item(column.ColumnName)
                             ' RawCode values get a 0x prefix in the export; empty codes stay
                             ' empty.
                             If column.ColumnName = "RawCode" And val <> "" Then val = "0x" & val
-                            sb.Append(titles).Append(val)
-                            titles = ","
+                            sb.Append(separator).Append(val)
+                            separator = ","
                         Next
                         _saveWriter.WriteLine(sb.ToString)
                     Next
@@ -492,7 +492,7 @@ Partial Public Class FormDPC
         Dim indx As Integer
         Dim openFile As New OpenFileDialog
         Dim d_view As New DataView
-        Dim titles As String = ""
+        Dim separator As String = ""
         Dim val As String = ""
         LabelFilePrefix.Text = "Append to Existing File"
         LabelFileName.Text = ""
@@ -524,7 +524,7 @@ Partial Public Class FormDPC
 
                 Dim sb As New StringBuilder
                 For indx = 0 To recordCount - 1
-                    titles = ""
+                    separator = ""
                     sb = New StringBuilder
                     For Each column As DataColumn In det_table.Columns
                         If column.ColumnName = "Date & Time" Then
@@ -534,8 +534,8 @@ Partial Public Class FormDPC
 
                         End If
 
-                        sb.Append(titles).Append(val)
-                        titles = ","
+                        sb.Append(separator).Append(val)
+                        separator = ","
                     Next
                     _saveWriter.WriteLine(sb.ToString)
                 Next

@@ -87,8 +87,8 @@ Partial Public Class FormDPC
     End Sub
 
     Private Sub ButtonScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonScan.Click
-        Dim J, bob, matched_int As Integer
-        Dim matched As String()
+        Dim J, counter, matched_int As Integer
+        Dim freq_parts As String()
         Dim valstring As String = ""
         Dim I As Integer = 0
         Dim freq As Integer = 0
@@ -106,11 +106,11 @@ Partial Public Class FormDPC
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
         For J = 0 To occur_table.Rows.Count - 1 'work down the whole 'occur_table'
-            bob += 1
+            counter += 1
             ' The bar advances one step every 501 rows and wraps back to 0 after 99, so it shows
             ' activity rather than overall progress.
-            If bob > 500 Then
-                bob = 0
+            If counter > 500 Then
+                counter = 0
                 ToolStripProgressBar1.Value += 1
                 If ToolStripProgressBar1.Value > 99 Then
                     ToolStripProgressBar1.Value = 0
@@ -122,14 +122,14 @@ Partial Public Class FormDPC
             If J > 10000 Then
                 System.Windows.Forms.Application.DoEvents()
             End If
-            matched = Split(occur_table.Rows(J).Item("Frequency"), ".") 'pick out the row's 'Frequency' as 2 halves
-            If matched.Length > 1 Then
-                valstring = matched(1) 'pick out the second half (just what comes after the dot)
+            freq_parts = Split(occur_table.Rows(J).Item("Frequency"), ".") 'pick out the row's 'Frequency' as 2 halves
+            If freq_parts.Length > 1 Then
+                valstring = freq_parts(1) 'pick out the second half (just what comes after the dot)
             Else
                 valstring = ""
             End If
             matched_int = 0
-            freq = Val(matched(0))  'set freq to first string, convert to double precision
+            freq = Val(freq_parts(0))  'set freq to first string, convert to double precision
             ' Suffix ".7" detections store a coded interval. Values below 102 become 3 * n + 550
             ' (for example 50 becomes 700), and anything larger becomes 0. The frequency is
             ' rewritten to ".0" so the row falls through to Case "0".

@@ -586,11 +586,11 @@ Partial Public Class FormDPC
         tag_table.Columns.Add("Type", Type.GetType("System.String"))
         tag_table.Columns.Add("FullScale", Type.GetType("System.String"))
         tag_table.Columns.Add("Detections", Type.GetType("System.Int32"))
-        Dim primaryColumns2(1) As DataColumn
-        primaryColumns2(0) = tag_table.Columns("Name")
+        Dim tagColumns(1) As DataColumn
+        tagColumns(0) = tag_table.Columns("Name")
         ' Name is the key, so a repeated tag name in the file, or one already in tag_table from an
         ' earlier load, throws and is reported under "Data errors".
-        tag_table.PrimaryKey = primaryColumns2
+        tag_table.PrimaryKey = tagColumns
 
         LMCfreqs_table.Columns.Add("tagfreq", Type.GetType("System.String"))
         LMCfreqs_table.Columns.Add("LMCvalue", Type.GetType("System.String"))

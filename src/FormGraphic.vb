@@ -92,7 +92,7 @@ Public Class FormGraphic
             ' Difference between end and start and therefore end time in minutes
             Dim totaltime As Decimal
 
-            Dim produceCount As Integer = 0
+            Dim detectionCount As Integer = 0
             Dim tagCount As Integer = 0
             ' Defines the color for dates and times, other names
             Dim Solid As New SolidBrush(Color.Black)
@@ -109,7 +109,7 @@ Public Class FormGraphic
                 cv.RowFilter = "Confidence > '1'"
             End Try
 
-            produceCount = cv.Count
+            detectionCount = cv.Count
 
             Dim formGraphics As Graphics
 
@@ -223,7 +223,7 @@ Public Class FormGraphic
                 formGraphics.FillEllipse(brush, New Rectangle(first_bar_x - 16, 14 * j + (upp_left_y - 12), 10, 10))
 
                 ' Loop through all images examined
-                For i = 1 To produceCount
+                For i = 1 To detectionCount
                     Try
                         dateadd = CDate(cv.Item(i - 1).Item("Date & Time"))
                         If dateadd > ed Or dateadd < sd Then Continue For
