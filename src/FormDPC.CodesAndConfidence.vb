@@ -240,7 +240,7 @@ Partial Public Class FormDPC
         '1. filter "clearly inside confidence range"
         Dim dv As New DataView(det_table)           'to be sorted and filtered
         dv.Sort = "Receiver, ID, Date & Time"  'for the consecutive detection (time between) part
-        dv.RowFilter = "Confidence = '" & 1 & "'"
+        dv.RowFilter = "Confidence = '1'"
 
         max2 = dv.Count - 1
         If max2 >= 0 Then
@@ -261,7 +261,6 @@ Partial Public Class FormDPC
                 If i > 10000 Then Application.DoEvents()
 
                 pic = dv(i).Item("Interval")
-                rrx = dv(i).Item("Frequency")
                 If pic > teleMAX Or pic < teleMIN Then
                     dv(i).Item("Confidence") = 0   'do the Telemetry value here for those with 1 confidence
                 End If
@@ -273,7 +272,7 @@ Partial Public Class FormDPC
         dv.Sort = "Receiver, ID, Date & Time"  'for the consecutive detection (time between) part
         ' 5 is in this filter, so rows raised to 5 below stay in the view and the indices do not
         ' shift during the loop.
-        dv.RowFilter = "Confidence = '" & 4 & "'" & " or " & "Confidence = '" & 2 & "'" & " or " & "Confidence = '" & 5 & "'" & " or " & "Confidence = '" & 3 & "'"
+        dv.RowFilter = "Confidence = '4' or Confidence = '2' or Confidence = '5' or Confidence = '3'"
         DGVoccur.DataSource = dv
         ' Count - 2 leaves room for the pair (i, i + 1). Fewer than two rows skip the scan.
         max2 = dv.Count - 2
@@ -305,7 +304,7 @@ Partial Public Class FormDPC
                             ' DateDiff counts minute boundaries crossed, not elapsed time, so
                             ' 10:00:59 to 10:01:00 counts as 1. The test is strict, so a count
                             ' equal to ConfMinutes does not qualify.
-                            If CInt(System.Math.Abs(DateDiff(DateInterval.Minute, CurrentDetectionTime, NextDetectionTime))) < ConfMinutes Then
+                            If Math.Abs(DateDiff(DateInterval.Minute, CurrentDetectionTime, NextDetectionTime)) < ConfMinutes Then
                                 dv(i).Item("Confidence") = 5
                                 dv(i + 1).Item("Confidence") = 5
                             End If

@@ -687,11 +687,11 @@ Partial Public Class FormDPC
                 Try
                     While Not _fileReader.EndOfStream
                         Dim retrieved_row() As String
-                        ' Each line needs at least eleven comma fields, indexes 0 to TELE_SEARCH;
+                        ' Each line needs at least eleven comma fields, indexes 0 to 10;
                         ' fields past the eleventh are ignored. A shorter line throws and is
                         ' caught below, and rows added before it stay in occur_table.
                         retrieved_row = Split(_fileReader.ReadLine(), ",")
-                        occur_table.Rows.Add(retrieved_row(0), retrieved_row(1), retrieved_row(2), retrieved_row(3), retrieved_row(4), retrieved_row(5), retrieved_row(6), retrieved_row(7), retrieved_row(8), retrieved_row(9), retrieved_row(TELE_SEARCH))
+                        occur_table.Rows.Add(retrieved_row(0), retrieved_row(1), retrieved_row(2), retrieved_row(3), retrieved_row(4), retrieved_row(5), retrieved_row(6), retrieved_row(7), retrieved_row(8), retrieved_row(9), retrieved_row(10))
 
                         DetCount += 1
                     End While

@@ -80,7 +80,6 @@ Partial Public Class FormDPC
             Else
                 LatLonNSEW = False
             End If
-            Dim TEMPTRI As Boolean = FormADV.LatLonNSEW.Checked
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         End Try
@@ -90,7 +89,6 @@ Partial Public Class FormDPC
         Dim J, counter, matched_int As Integer
         Dim freq_parts As String()
         Dim valstring As String = ""
-        Dim I As Integer = 0
         Dim freq As Integer = 0
         Dim aTelem As Boolean = False
         Dim tag As String
@@ -142,7 +140,7 @@ Partial Public Class FormDPC
                 End If
                 occur_table.Rows(J).Item("Interval") = act_pi_temp
                 Dim freqString As String = occur_table.Rows(J).Item("Frequency")
-                freqString = (Replace(freqString, ".7", ".0"))
+                freqString = Replace(freqString, ".7", ".0")
                 occur_table.Rows(J).Item("Frequency") = freqString
             End If
             ' Suffix ".9" detections carry an index into ACT_PIs rather than a pulse interval.
@@ -158,7 +156,7 @@ Partial Public Class FormDPC
                 End If
                 occur_table.Rows(J).Item("Interval") = act_pi_temp
                 Dim freqString As String = occur_table.Rows(J).Item("Frequency")
-                freqString = (Replace(freqString, ".9", ".0"))
+                freqString = Replace(freqString, ".9", ".0")
                 occur_table.Rows(J).Item("Frequency") = freqString
             End If
             Select Case valstring

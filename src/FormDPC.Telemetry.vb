@@ -4,12 +4,8 @@ Partial Public Class FormDPC
     Private Sub ButtonScanTelemetry_Click(sender As Object, e As EventArgs) Handles ButtonScanTelemetry.Click
 
         Dim j, m, k As Integer
-        Dim chex As Integer
-        Dim minutesSinceId As Object
-        Dim minutesOffset As Object
-        minutesOffset = FormAdvOptions.MinutesSinceIDUpDown.Value
-        minutesSinceId = minutesOffset
-        Dim ID As String = ""
+        Dim minutesSinceId As Long
+        Dim minutesOffset As Long
         Dim freq As String ' frequency text
         Dim scan_freq As String ' frequency to scan
         Dim rec As String ' receiver text
@@ -91,7 +87,6 @@ Partial Public Class FormDPC
                             NextDetectionTime = view1.Item(j + i)("date & time")
                             scan_freq = view1.Item(j + i)("frequency")
                             scan_rec = view1.Item(j + i)("receiver")
-                            chex = view1.Item(j + i)("confidence")
                             If scan_freq = freq And scan_rec = rec Then k = j + i ' success!
                         End If
                     End If

@@ -81,9 +81,7 @@ Public Class FormGraphic
 
             ' This routine is used to present each image within a timeline, chart style
 
-            Dim freq As Long = 1
-
-            Dim i, nitems As Integer
+            Dim i As Integer
 
             ' Dateadd is the running start time
             Dim dateadd As Date
@@ -149,7 +147,7 @@ Public Class FormGraphic
             ' Setup Graphics Environment within Picture Box
             '--------------------------------------------------------------------
             ' Set up graphics drawing area, establishing setup parameters
-            Dim bmp As New Bitmap(900, PictureBox1.Height(), Imaging.PixelFormat.Format32bppArgb)
+            Dim bmp As New Bitmap(900, PictureBox1.Height, Imaging.PixelFormat.Format32bppArgb)
 
             ' At 200 dpi a font's point size scales to more pixels: 4.5 pt is 4.5 * 200 / 72 =
             ' 12.5 pixels. Rectangle coordinates stay in pixels.
@@ -167,8 +165,6 @@ Public Class FormGraphic
             '------------------------------------------------------------------
 
             dateadd = sd
-
-            Dim ptr As CurrencyManager
 
             ' Defines text settings for text within the graph
             Dim xFont As New Font("Arial", 4.5)

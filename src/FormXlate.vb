@@ -64,7 +64,7 @@ Public Class FormXlate
         ' Output goes to a temporary file first. The chosen file is only written when a
         ' translation happened and the save dialog is confirmed.
         tfilename = System.IO.Path.GetTempFileName() ' get a temporary file name
-        Dim tsw As Object = New IO.StreamWriter(tfilename) ' open the temp file for writing
+        Dim tsw As New IO.StreamWriter(tfilename) ' open the temp file for writing
 
         ' read the translation entries
         Dim xtf As IO.StreamReader ' translate file (original)
@@ -189,10 +189,9 @@ Public Class FormXlate
                         followon = ""
                     End If
                     Dim i As Integer
-                    i = i
                     ' Lines whose fifth field differs from the header value are copied unchanged.
                     If spc <> dropped Then
-                        tsw.writeline(xLine)
+                        tsw.WriteLine(xLine)
                         Continue Do
                     End If
 
@@ -221,7 +220,7 @@ Public Class FormXlate
 
             Loop While xLine IsNot Nothing
             xt2.Close()
-            tsw.close()
+            tsw.Close()
 
 
         Catch
